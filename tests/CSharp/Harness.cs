@@ -1,0 +1,102 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Text;
+using System.Threading;
+using System.Windows.Forms;
+
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
+namespace SampleTests
+{
+	/// <summary>The printer stand-in of stubs/, started for one test; Recording is what it was sent.</summary>
+	public sealed class StandIn : IDisposable
+	{
+		static readonly string Root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."));
+		readonly string file = Path.GetTempFileName();
+		readonly Process process;
+
+		public StandIn(string args = "")
+		{
+			process = Process.Start(new ProcessStartInfo(Path.Combine(Root, "stubs/build/printer-standin"), "\"" + file + "\" " + args)
+				{ UseShellExecute = false, RedirectStandardOutput = true });
+			process.StandardOutput.ReadLine();
+		}
+
+		public static string Path002 { get { return Path.Combine(Root, "002_BELLANONETSamplePrint/src"); } }
+
+		public byte[] Recording
+		{
+			get
+			{
+				long last = -1;
+				while (new FileInfo(file).Length != last) { last = new FileInfo(file).Length; Thread.Sleep(300); }
+				return File.ReadAllBytes(file);
+			}
+		}
+
+		public string Text { get { return Encoding.ASCII.GetString(Recording); } }
+
+		public void Dispose()
+		{
+			Process.Start("kill", "-TERM " + process.Id).WaitForExit();
+			process.WaitForExit();
+			File.Delete(file);
+		}
+	}
+
+	/// <summary>Drives a form as a user does: by captions, the IP box, and the message boxes it shows.</summary>
+	public static class Ui
+	{
+		public static T Show<T>(T form) where T : Form
+		{
+			form.Show();
+			Application.DoEvents();
+			return form;
+		}
+
+		public static Button Button(Form form, string caption)
+		{
+			return form.Controls.OfType<Button>().Single(b => b.Text == caption);
+		}
+
+		public static void TypeIp(Form form, string ip)
+		{
+			IPAddress any;
+			form.Controls.OfType<TextBox>().First(t => IPAddress.TryParse(t.Text, out any)).Text = ip;
+		}
+
+		/// <summary>Clicks the button and answers the dialogs it opens; returns the message boxes' texts.</summary>
+		public static List<string> Click(Form form, string caption, Action<Form> onDialog = null)
+		{
+			var shown = new List<string>();
+			var timer = new System.Windows.Forms.Timer { Interval = 100 };
+			timer.Tick += delegate {
+				foreach (Form open in Application.OpenForms.Cast<Form>().ToList()) {
+					if (open.GetType().Name == "MessageBoxForm") {
+						shown.Add((string)open.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(open));
+						open.Close();
+					} else if (open != form && open.Modal && onDialog != null) {
+						onDialog(open);
+					}
+				}
+			};
+			timer.Start();
+			Button(form, caption).PerformClick();
+			timer.Stop();
+			return shown;
+		}
+
+		/// <summary>Whether the bytes hold the sequence.</summary>
+		public static int Find(byte[] data, params byte[] seq)
+		{
+			for (int i = 0; i + seq.Length <= data.Length; i++)
+				if (data.Skip(i).Take(seq.Length).SequenceEqual(seq))
+					return i;
+			return -1;
+		}
+	}
+}

@@ -1,0 +1,89 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq
+Imports System.Net
+Imports System.Reflection
+Imports System.Text
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>The printer stand-in of stubs/, started for one test; Recording is what it was sent.</summary>
+Public NotInheritable Class StandIn
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."))
+    Private ReadOnly file As String = Path.GetTempFileName()
+    Private ReadOnly process As Process
+
+    Public Sub New(Optional ByVal args As String = "")
+        process = Process.Start(New ProcessStartInfo(Path.Combine(Root, "stubs/build/printer-standin"), """" & file & """ " & args) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True})
+        process.StandardOutput.ReadLine()
+    End Sub
+
+    Public ReadOnly Property Recording As Byte()
+        Get
+            Dim last As Long = -1
+            While New FileInfo(file).Length <> last
+                last = New FileInfo(file).Length
+                Thread.Sleep(300)
+            End While
+            Return IO.File.ReadAllBytes(file)
+        End Get
+    End Property
+
+    Public ReadOnly Property Text As String
+        Get
+            Return Encoding.ASCII.GetString(Recording)
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Process.Start("kill", "-TERM " & process.Id).WaitForExit()
+        process.WaitForExit()
+        IO.File.Delete(file)
+    End Sub
+End Class
+
+''' <summary>Drives a form as a user does: by captions, the port list, the IP box and its message boxes.</summary>
+Public Module Ui
+    Public Function Show(Of T As Form)(ByVal form As T) As T
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Public Function Button(ByVal form As Form, ByVal caption As String) As Button
+        Return form.Controls.OfType(Of Button)().Single(Function(b) b.Text = caption)
+    End Function
+
+    ''' <summary>Picks the port by its text in the port list, if the form has one, and types the IP.</summary>
+    Public Sub Choose(ByVal form As Form, ByVal port As String, Optional ByVal ip As String = "127.0.0.1")
+        Dim any As IPAddress = Nothing
+        For Each list In form.Controls.OfType(Of ComboBox)()
+            list.SelectedItem = port
+        Next
+        form.Controls.OfType(Of TextBox)().First(Function(t) IPAddress.TryParse(t.Text, any)).Text = ip
+    End Sub
+
+    ''' <summary>Clicks the button and answers the dialogs it opens; returns the message boxes' texts.</summary>
+    Public Function Click(ByVal form As Form, ByVal caption As String, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If open.GetType().Name = "MessageBoxForm" Then
+                                           shown.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
+                                           open.Close()
+                                       ElseIf open IsNot form AndAlso open.Modal AndAlso onDialog IsNot Nothing Then
+                                           onDialog(open)
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Button(form, caption).PerformClick()
+        timer.Stop()
+        Return shown
+    End Function
+End Module

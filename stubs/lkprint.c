@@ -196,7 +196,7 @@ int OpenPort(const char *name, int n)
 	memset(&cur, 0, sizeof cur);
 	sts = 0;
 	werr = 0;
-	cmd(ESC, '@', 0);
+	out((unsigned char[]) { ESC, '@' }, 2);
 	return werr ? (ClosePort(), LK_FAIL) : LK_SUCCESS;
 }
 
@@ -334,13 +334,16 @@ static int print2d(int cn, const char *data, int length, const unsigned char set
 {
 	struct state s = { alignment };
 	int i, n = length > 0 && length < (int)strlen(data) ? length : (int)strlen(data);
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
+	char *store = malloc(n + 1);
+	if (begin() != LK_SUCCESS || !store)
+		return free(store), LK_NOT_OPENED;
+	store[0] = '0';
+	memcpy(store + 1, data, n);
 	set_state(s);
 	for (i = 0; i < nset; i++)
 		sym2d(cn, set[i][0], &set[i][1], 1);
-	sym2d(cn, 80, "0", 1);
-	out(data, n);
+	sym2d(cn, 80, store, n + 1);
+	free(store);
 	sym2d(cn, 81, "0", 1);
 	out("\n", 1);
 	reset_state();

@@ -38,7 +38,7 @@ namespace SampleTests
 			}
 		}
 
-		public string Text { get { return Encoding.ASCII.GetString(Recording); } }
+		public string Text { get { return Encoding.GetEncoding(28591).GetString(Recording); } }
 
 		public void Dispose()
 		{

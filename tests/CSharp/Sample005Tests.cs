@@ -22,6 +22,40 @@ namespace SampleTests
 			}
 		}
 
+		const string BlackMarkOn = "\u001d(F\u0004\u0000\u0001\u0000\u0018\u0001", BlackMarkSearch = "\u001d\u000c";
+
+		static string Print(string caption)
+		{
+			using (var printer = new StandIn())
+			using (var form = Show(new Form1())) {
+				TypeIp(form, "127.0.0.1");
+				Click(form, "Connect");
+				Assert.Empty(Click(form, caption));
+				string rec = printer.Text;
+				Assert.True(rec.IndexOf(BlackMarkOn) > 0);
+				Assert.EndsWith(BlackMarkSearch, rec);
+				return rec.Substring(rec.IndexOf(BlackMarkOn));
+			}
+		}
+
+		[Fact]
+		public void PrintTextSendsTheReceiptBetweenTheBlackMarkCommands()
+		{
+			string rec = Print("Print Text");
+			Assert.Contains("\u001ba\u0001Thank you for coming to our shop!\n\u001ba\u0000", rec);
+			Assert.True(rec.IndexOf("Chicken") < rec.IndexOf("Drink") && rec.IndexOf("Drink") < rec.IndexOf("Change"));
+			Assert.Contains("\u001bE\u0001\u001d!\u0010Total            $157.50\n\u001bE\u0000\u001d!\u0000", rec);
+		}
+
+		[Fact]
+		public void PrintBarCodeSendsTheBarcodesBetweenTheBlackMarkCommands()
+		{
+			string rec = Print("Print BarCode");
+			Assert.Contains("\u001dkE\u000a1234567890", rec);
+			Assert.Contains("\u001dkI\u0007{C12345", rec);
+			Assert.Contains("\u001dkG\u000cA1029384756A", rec);
+		}
+
 		[Fact]
 		public void ConnectWithNothingListeningFails()
 		{

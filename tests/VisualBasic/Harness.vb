@@ -35,7 +35,7 @@ Public NotInheritable Class StandIn
 
     Public ReadOnly Property Text As String
         Get
-            Return Encoding.ASCII.GetString(Recording)
+            Return Encoding.GetEncoding(28591).GetString(Recording)
         End Get
     End Property
 

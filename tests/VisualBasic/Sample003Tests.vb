@@ -13,4 +13,32 @@ Public Class Sample003Tests
             Assert.False(Button(form, "Print TTF").Enabled)
         End Using
     End Sub
+
+    Private Shared ReadOnly BlackMarkOn As String = ChrW(29) & "(F" & ChrW(4) & ChrW(0) & ChrW(1) & ChrW(0) & ChrW(24) & ChrW(1)
+
+    Private Shared Function Print(ByVal caption As String) As String
+        Using printer As New StandIn(), form = Show(New Form1())
+            Choose(form, Nothing)
+            Click(form, "Connect")
+            Assert.Empty(Click(form, caption))
+            Dim rec = printer.Text
+            Assert.True(rec.IndexOf(BlackMarkOn) > 0)
+            Assert.EndsWith(ChrW(29) & ChrW(12), rec)
+            Return rec.Substring(rec.IndexOf(BlackMarkOn))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PrintTextSendsTheReceiptBetweenTheBlackMarkCommands()
+        Dim rec = Print("Print Text")
+        Assert.Contains(ChrW(27) & "a" & ChrW(1) & "Thank you for coming to our shop!" & vbCrLf & ChrW(27) & "a" & ChrW(0) & "Chicken", rec)
+        Assert.Contains(ChrW(27) & "-" & ChrW(1) & "Tax(5%)", rec)
+    End Sub
+
+    <Fact>
+    Public Sub PrintBarcodeSendsTheBarcodesBetweenTheBlackMarkCommands()
+        Dim rec = Print("Print Barcode")
+        Assert.Contains(ChrW(29) & "kI" & ChrW(10) & "{ACODE 128", rec)
+        Assert.Contains(ChrW(29) & "kG" & ChrW(12) & "A1029384756A", rec)
+    End Sub
 End Class

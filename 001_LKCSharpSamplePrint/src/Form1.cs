@@ -499,18 +499,16 @@ namespace LKCSharpSamplePrint
 				152, 32, 0);
 			
 			LKPrint.PrintNormal("Print Underline(32x32)\n");
-			// The "32x32" underline group passes size 28, so it prints at the same size as the
-			// 28x28 group.
 			LKPrint.PrintText2Image("Tahoma Font", "Tahoma",
-				32, 28, 0);
+				32, 32, 0);
 			LKPrint.PrintText2Image("Tahoma Font", "Tahoma",
-				37, 28, 0);
+				37, 32, 0);
 			LKPrint.PrintText2Image("Tahoma Font", "Tahoma", 
-				38, 28, 0);
+				38, 32, 0);
 			LKPrint.PrintText2Image("Tahoma Font", "Tahoma", 
-				40, 28, 0);
+				40, 32, 0);
 			LKPrint.PrintText2Image("Tahoma Font", "Tahoma", 
-				168, 28, 0);
+				168, 32, 0);
 			LKPrint.PrintNormal("--True-Type Font Printing End.--\n\n");
 			LKPrint.PrintNormal("\x1b|fP"); //full cut															
 		}

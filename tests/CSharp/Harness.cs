@@ -90,13 +90,39 @@ namespace SampleTests
 			return shown;
 		}
 
-		/// <summary>Whether the bytes hold the sequence.</summary>
-		public static int Find(byte[] data, params byte[] seq)
+		/// <summary>Answers a file dialog: opens the file, or cancels where it is null.</summary>
+		public static Action<Form> Pick(string file)
 		{
-			for (int i = 0; i + seq.Length <= data.Length; i++)
-				if (data.Skip(i).Take(seq.Length).SequenceEqual(seq))
-					return i;
-			return -1;
+			return dialog => {
+				if (file != null)
+					dialog.Controls.OfType<ComboBox>().Single(c => c.GetType() == typeof(ComboBox) && !c.Text.Contains("*")).Text = file;
+				Button(dialog, file == null ? "Cancel" : "Open").PerformClick();
+			};
+		}
+
+		/// <summary>A .bmp file of w x h pixels, white with a black square in its top left corner.</summary>
+		public static string Bitmap(int w, int h)
+		{
+			string file = Path.Combine(Path.GetTempPath(), "sample-" + w + "x" + h + ".bmp");
+			using (var image = new System.Drawing.Bitmap(w, h))
+			using (var g = System.Drawing.Graphics.FromImage(image)) {
+				g.Clear(System.Drawing.Color.White);
+				g.FillRectangle(System.Drawing.Brushes.Black, 0, 0, h / 2, h / 2);
+				image.Save(file, System.Drawing.Imaging.ImageFormat.Bmp);
+			}
+			return file;
+		}
+
+		/// <summary>The raster images (GS v 0) in a recording: width in dots, height, and whether any dot is set.</summary>
+		public static List<Tuple<int, int, bool>> Images(string rec)
+		{
+			var images = new List<Tuple<int, int, bool>>();
+			for (int i = rec.IndexOf("\u001dv0"); i >= 0; i = rec.IndexOf("\u001dv0", i + 1)) {
+				int bytes = rec[i + 4] + 256 * rec[i + 5], h = rec[i + 6] + 256 * rec[i + 7];
+				images.Add(Tuple.Create(bytes * 8, h, rec.Substring(i + 8, bytes * h).Any(c => c != 0)));
+				i += 8 + bytes * h - 1;
+			}
+			return images;
 		}
 	}
 }

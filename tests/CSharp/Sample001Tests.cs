@@ -1,4 +1,5 @@
 extern alias sample001;
+using System;
 using System.Linq;
 using Xunit;
 using static SampleTests.Ui;
@@ -100,6 +101,36 @@ namespace SampleTests
 					rec.IndexOf("\u001d\\\u0003\u0000HHHH"), rec.IndexOf("\u001d$!\u0000%%%%"), rec.IndexOf("\f===="), rec.IndexOf("\u001dkI\u0010{A18091028-424-2") };
 				Assert.DoesNotContain(-1, order);
 				Assert.Equal(order.OrderBy(i => i), order);
+			}
+		}
+
+		[Fact]
+		public void PrintBitmapPrintsTheChosenFileAndNothingWhenCancelled()
+		{
+			Form1 form;
+			using (var printer = Connected(out form))
+			using (form) {
+				Assert.Empty(Click(form, "Print Bitmap", Pick(Bitmap(64, 16))));
+				Assert.Empty(Click(form, "Print Bitmap", Pick(null)));
+				string rec = printer.Text;
+				Assert.Equal(new[] { Tuple.Create(64, 16, true) }, Images(rec));
+				Assert.Contains("\u001ba\u0001\u001dv0\u0000\u0008\u0000\u0010\u0000\u00ff", rec);
+				Assert.Equal(3, rec.Split(new[] { "\u001dVA\u0000" }, 0).Length);
+			}
+		}
+
+		[Fact]
+		public void PrintTtfPrintsEachSampleAsAnImageOfItsSize()
+		{
+			Form1 form;
+			using (var printer = Connected(out form))
+			using (form) {
+				Assert.Empty(Click(form, "Print TTF"));
+				var images = Images(printer.Text);
+				Assert.Equal(45, images.Count);
+				Assert.All(images, image => Assert.True(image.Item3));
+				Assert.True(images[0].Item2 < images[15].Item2 && images[15].Item2 < images[30].Item2);
+				Assert.Equal(images[30].Item2, images[40].Item2);
 			}
 		}
 

@@ -1,3 +1,4 @@
+using System;
 using System.Windows.Forms;
 using LKCSharpSampleBM;
 using Xunit;
@@ -24,13 +25,13 @@ namespace SampleTests
 
 		const string BlackMarkOn = "\u001d(F\u0004\u0000\u0001\u0000\u0018\u0001", BlackMarkSearch = "\u001d\u000c";
 
-		static string Print(string caption)
+		static string Print(string caption, Action<Form> onDialog = null)
 		{
 			using (var printer = new StandIn())
 			using (var form = Show(new Form1())) {
 				TypeIp(form, "127.0.0.1");
 				Click(form, "Connect");
-				Assert.Empty(Click(form, caption));
+				Assert.Empty(Click(form, caption, onDialog));
 				string rec = printer.Text;
 				Assert.True(rec.IndexOf(BlackMarkOn) > 0);
 				Assert.EndsWith(BlackMarkSearch, rec);
@@ -54,6 +55,28 @@ namespace SampleTests
 			Assert.Contains("\u001dkE\u000a1234567890", rec);
 			Assert.Contains("\u001dkI\u0007{C12345", rec);
 			Assert.Contains("\u001dkG\u000cA1029384756A", rec);
+		}
+
+		[Fact]
+		public void PrintBitmapPrintsTheChosenFileBetweenTheBlackMarkCommands()
+		{
+			Assert.Equal(new[] { Tuple.Create(200, 40, true) }, Images(Print("Print Bitmap", Pick(Bitmap(200, 40)))));
+		}
+
+		[Fact]
+		public void PrintBitmapOfAFileThatIsNoBitmapPrintsNoImage()
+		{
+			string file = System.IO.Path.GetTempFileName() + ".bmp";
+			System.IO.File.WriteAllText(file, "not a bitmap");
+			Assert.Equal(BlackMarkOn + BlackMarkSearch, Print("Print Bitmap", Pick(file)));
+		}
+
+		[Fact]
+		public void PrintTtfPrintsEachSampleBetweenTheBlackMarkCommands()
+		{
+			var images = Images(Print("Print TTF"));
+			Assert.Equal(45, images.Count);
+			Assert.All(images, image => Assert.True(image.Item3));
 		}
 
 		[Fact]

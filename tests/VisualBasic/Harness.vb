@@ -86,4 +86,37 @@ Public Module Ui
         timer.Stop()
         Return shown
     End Function
+
+    ''' <summary>Answers a file dialog: opens the file, or cancels where it is Nothing.</summary>
+    Public Function Pick(ByVal file As String) As Action(Of Form)
+        Return Sub(dialog)
+                   If file IsNot Nothing Then
+                       dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("*")).Text = file
+                   End If
+                   Button(dialog, If(file Is Nothing, "Cancel", "Open")).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>A .bmp file of w x h pixels, white with a black square in its top left corner.</summary>
+    Public Function Bitmap(ByVal w As Integer, ByVal h As Integer) As String
+        Dim file = Path.Combine(Path.GetTempPath(), "sample-vb-" & w & "x" & h & ".bmp")
+        Using image As New System.Drawing.Bitmap(w, h), g = System.Drawing.Graphics.FromImage(image)
+            g.Clear(System.Drawing.Color.White)
+            g.FillRectangle(System.Drawing.Brushes.Black, 0, 0, h \ 2, h \ 2)
+            image.Save(file, System.Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        Return file
+    End Function
+
+    ''' <summary>The raster images (GS v 0) in a recording: width in dots, height, and whether any dot is set.</summary>
+    Public Function Images(ByVal rec As String) As List(Of Tuple(Of Integer, Integer, Boolean))
+        Dim found As New List(Of Tuple(Of Integer, Integer, Boolean))
+        Dim i = rec.IndexOf(ChrW(29) & "v0")
+        While i >= 0
+            Dim bytes = AscW(rec(i + 4)) + 256 * AscW(rec(i + 5)), h = AscW(rec(i + 6)) + 256 * AscW(rec(i + 7))
+            found.Add(Tuple.Create(bytes * 8, h, rec.Substring(i + 8, bytes * h).Any(Function(c) c <> ChrW(0))))
+            i = rec.IndexOf(ChrW(29) & "v0", i + 8 + bytes * h)
+        End While
+        Return found
+    End Function
 End Module

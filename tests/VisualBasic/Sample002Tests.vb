@@ -58,6 +58,19 @@ Public Class Sample002Tests
     End Sub
 
     <Fact>
+    Public Sub PrintBitmapPrintsTheLogoOfTheWorkingDirectory()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Equal({Tuple.Create(200, 50, False)}, Images(Print("Print Bitmap")))
+    End Sub
+
+    <Fact>
+    Public Sub PrintTtfPrintsEachSampleAsAnImage()
+        Dim images = Ui.Images(Print("Print TTF"))
+        Assert.Equal(45, images.Count)
+        Assert.All(images, Sub(image) Assert.True(image.Item3))
+    End Sub
+
+    <Fact>
     Public Sub ANonzeroStatusPrintsNothing()
         Using printer As New StandIn("-s 16"), form = Show(New Form1())
             Choose(form, "TCP/IP")

@@ -16,11 +16,11 @@ Public Class Sample003Tests
 
     Private Shared ReadOnly BlackMarkOn As String = ChrW(29) & "(F" & ChrW(4) & ChrW(0) & ChrW(1) & ChrW(0) & ChrW(24) & ChrW(1)
 
-    Private Shared Function Print(ByVal caption As String) As String
+    Private Shared Function Print(ByVal caption As String, Optional ByVal onDialog As Action(Of Form) = Nothing) As String
         Using printer As New StandIn(), form = Show(New Form1())
             Choose(form, Nothing)
             Click(form, "Connect")
-            Assert.Empty(Click(form, caption))
+            Assert.Empty(Click(form, caption, onDialog))
             Dim rec = printer.Text
             Assert.True(rec.IndexOf(BlackMarkOn) > 0)
             Assert.EndsWith(ChrW(29) & ChrW(12), rec)
@@ -40,5 +40,20 @@ Public Class Sample003Tests
         Dim rec = Print("Print Barcode")
         Assert.Contains(ChrW(29) & "kI" & ChrW(10) & "{ACODE 128", rec)
         Assert.Contains(ChrW(29) & "kG" & ChrW(12) & "A1029384756A", rec)
+    End Sub
+
+    <Fact>
+    Public Sub PrintBitmapPrintsTheChosenFileBetweenTheBlackMarkCommands()
+        Dim rec = Print("Print Bitmap", Pick(Bitmap(48, 24)))
+        Assert.Equal({Tuple.Create(48, 24, True)}, Images(rec))
+        Assert.StartsWith(BlackMarkOn & ChrW(27) & "a" & ChrW(1) & ChrW(29) & "v0", rec)
+    End Sub
+
+    <Fact>
+    Public Sub PrintTtfPrintsTheSamplesThenTheChosenBitmap()
+        Dim images = Ui.Images(Print("Print TTF", Pick(Bitmap(48, 24))))
+        Assert.Equal(46, images.Count)
+        Assert.All(images, Sub(image) Assert.True(image.Item3))
+        Assert.Equal(Tuple.Create(48, 24, True), images.Last())
     End Sub
 End Class

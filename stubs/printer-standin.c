@@ -5,7 +5,7 @@
  * start, and plays the card reader with the card given at its start. See lkprint.c for the wire
  * protocol.
  *
- * usage: printer-standin OUTFILE [-s STATUS] [-c TRACK1;TRACK2;TRACK3] [-l PATH]
+ * usage: printer-standin OUTFILE [-s STATUS] [-c TRACK1|TRACK2|TRACK3] [-l PATH]
  */
 #define _GNU_SOURCE
 #include <fcntl.h>
@@ -112,14 +112,14 @@ int main(int argc, char **argv)
 			status = atoi(optarg);
 		else if (opt == 'c')
 			for (p = strdup(optarg), opt = 0; opt < 3; opt++)
-				card[opt] = strsep(&p, ";");
+				card[opt] = strsep(&p, "|");
 		else if (opt == 'l')
 			link = optarg;
 		else
 			return 2;
 	}
 	if (optind >= argc) {
-		fprintf(stderr, "usage: printer-standin OUTFILE [-s STATUS] [-c TRACK1;TRACK2;TRACK3] [-l PATH]\n");
+		fprintf(stderr, "usage: printer-standin OUTFILE [-s STATUS] [-c TRACK1|TRACK2|TRACK3] [-l PATH]\n");
 		return 2;
 	}
 	out = open(argv[optind], O_WRONLY | O_CREAT | O_TRUNC, 0644);

@@ -69,6 +69,11 @@ Public Module Ui
 
     ''' <summary>Clicks the button and answers the dialogs it opens; returns the message boxes' texts.</summary>
     Public Function Click(ByVal form As Form, ByVal caption As String, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
+        Return Answer(Sub() Button(form, caption).PerformClick(), onDialog)
+    End Function
+
+    ''' <summary>Does what a user does and answers the dialogs that it opens; returns the message boxes' texts.</summary>
+    Public Function Answer(ByVal act As Action, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
@@ -76,15 +81,25 @@ Public Module Ui
                                        If open.GetType().Name = "MessageBoxForm" Then
                                            shown.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
                                            open.Close()
-                                       ElseIf open IsNot form AndAlso open.Modal AndAlso onDialog IsNot Nothing Then
+                                       ElseIf open.Modal AndAlso onDialog IsNot Nothing Then
                                            onDialog(open)
                                        End If
                                    Next
                                End Sub
         timer.Start()
-        Button(form, caption).PerformClick()
+        act()
         timer.Stop()
         Return shown
+    End Function
+
+    ''' <summary>Lets the form's timers run until the condition holds, for ten seconds or the seconds given at most.</summary>
+    Public Function Wait(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim until = DateTime.Now.AddSeconds(seconds)
+        While Not condition() AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Thread.Sleep(50)
+        End While
+        Return condition()
     End Function
 
     ''' <summary>Answers a file dialog: opens the file, or cancels where it is Nothing.</summary>

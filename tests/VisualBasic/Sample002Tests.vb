@@ -71,6 +71,19 @@ Public Class Sample002Tests
     End Sub
 
     <Fact>
+    Public Sub OpenOnCom1AndUsbPrintsThroughTheDevice()
+        For Each port In {"COM1:|/dev/ttyS0", "USB|/dev/usb/lp0"}
+            Using printer As New StandIn("-l " & port.Split("|"c)(1)), form = Show(New Form1())
+                Choose(form, port.Split("|"c)(0))
+                Assert.Empty(Click(form, "Open"))
+                Assert.Empty(Click(form, "Print Text"))
+                Assert.Empty(Click(form, "Close"))
+                Assert.Contains("Hamburger                                 $20.00", printer.Text)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ANonzeroStatusPrintsNothing()
         Using printer As New StandIn("-s 16"), form = Show(New Form1())
             Choose(form, "TCP/IP")

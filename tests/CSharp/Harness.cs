@@ -69,6 +69,18 @@ namespace SampleTests
 			form.Controls.OfType<TextBox>().First(t => IPAddress.TryParse(t.Text, out any)).Text = ip;
 		}
 
+		/// <summary>Connect enables the print button and Disconnect disables it again; then Exit closes the form.</summary>
+		public static void ConnectDisconnectAndExit(Form form, string print)
+		{
+			TypeIp(form, "127.0.0.1");
+			Xunit.Assert.Empty(Click(form, "Connect"));
+			Xunit.Assert.True(!Button(form, "Connect").Enabled && Button(form, "Disconnect").Enabled && Button(form, print).Enabled);
+			Xunit.Assert.Empty(Click(form, "Disconnect"));
+			Xunit.Assert.True(Button(form, "Connect").Enabled && !Button(form, "Disconnect").Enabled && !Button(form, print).Enabled);
+			Xunit.Assert.Empty(Click(form, "Exit"));
+			Xunit.Assert.True(form.IsDisposed);
+		}
+
 		/// <summary>Clicks the button and answers the dialogs it opens; returns the message boxes' texts.</summary>
 		public static List<string> Click(Form form, string caption, Action<Form> onDialog = null)
 		{

@@ -9,18 +9,11 @@ namespace SampleTests
 	public class Sample005Tests
 	{
 		[Fact]
-		public void ConnectAndDisconnectSwitchTheButtons()
+		public void ConnectDisconnectAndExit()
 		{
 			using (new StandIn())
-			using (var form = Show(new Form1())) {
-				TypeIp(form, "127.0.0.1");
-				Assert.Empty(Click(form, "Connect"));
-				Assert.False(Button(form, "Connect").Enabled);
-				Assert.True(Button(form, "Print Text").Enabled);
-				Assert.Empty(Click(form, "Disconnect"));
-				Assert.True(Button(form, "Connect").Enabled);
-				Assert.False(Button(form, "Print Text").Enabled);
-			}
+			using (var form = Show(new Form1()))
+				Ui.ConnectDisconnectAndExit(form, "Print Text");
 		}
 
 		const string BlackMarkOn = "\u001d(F\u0004\u0000\u0001\u0000\u0018\u0001", BlackMarkSearch = "\u001d\u000c";

@@ -67,6 +67,16 @@ Public Module Ui
         form.Controls.OfType(Of TextBox)().First(Function(t) IPAddress.TryParse(t.Text, any)).Text = ip
     End Sub
 
+    ''' <summary>Opening enables the print button and locks Exit, closing undoes both, then Exit closes the form.</summary>
+    Public Sub OpenCloseAndExit(ByVal form As Form, ByVal open As String, ByVal close As String, ByVal print As String)
+        Assert.Empty(Click(form, open))
+        Assert.True(Not Button(form, open).Enabled AndAlso Button(form, close).Enabled AndAlso Button(form, print).Enabled AndAlso Not Button(form, "Exit").Enabled)
+        Assert.Empty(Click(form, close))
+        Assert.True(Button(form, open).Enabled AndAlso Not Button(form, close).Enabled AndAlso Not Button(form, print).Enabled AndAlso Button(form, "Exit").Enabled)
+        Assert.Empty(Click(form, "Exit"))
+        Assert.True(form.IsDisposed)
+    End Sub
+
     ''' <summary>Clicks the button and answers the dialogs it opens; returns the message boxes' texts.</summary>
     Public Function Click(ByVal form As Form, ByVal caption As String, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
         Return Answer(Sub() Button(form, caption).PerformClick(), onDialog)

@@ -2,17 +2,10 @@ Imports BELLANO.NETSamplePrint
 
 Public Class Sample002Tests
     <Fact>
-    Public Sub OpenAndCloseSwitchTheButtons()
+    Public Sub OpenCloseAndExit()
         Using printer As New StandIn(), form = Show(New Form1())
             Choose(form, "TCP/IP")
-            Assert.Empty(Click(form, "Open"))
-            Assert.False(Button(form, "Open").Enabled)
-            Assert.False(Button(form, "Exit").Enabled)
-            Assert.True(Button(form, "Print 2D Barcode").Enabled)
-            Assert.Empty(Click(form, "Close"))
-            Assert.True(Button(form, "Open").Enabled)
-            Assert.True(Button(form, "Exit").Enabled)
-            Assert.False(Button(form, "Print Text").Enabled)
+            Ui.OpenCloseAndExit(form, "Open", "Close", "Print 2D Barcode")
         End Using
     End Sub
 

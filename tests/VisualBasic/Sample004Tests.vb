@@ -27,13 +27,10 @@ Public Class Sample004Tests
     End Function
 
     <Fact>
-    Public Sub OpenAndCloseSwitchTheButtons()
-        Using printer As New StandIn(), form = Opened("TCP/IP")
-            Assert.True(Button(form, "MSR Read").Enabled)
-            Assert.False(Button(form, "Exit").Enabled)
-            Assert.Empty(Click(form, "Close"))
-            Assert.False(Button(form, "MSR Read").Enabled)
-            Assert.True(Button(form, "Exit").Enabled)
+    Public Sub OpenCloseAndExit()
+        Using printer As New StandIn(), form = Show(New Form1())
+            Choose(form, "TCP/IP")
+            Ui.OpenCloseAndExit(form, "Open", "Close", "MSR Read")
         End Using
     End Sub
 

@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Windows.Forms;
 using LKCSharpSampleBM;
 using Xunit;
@@ -8,6 +9,18 @@ namespace SampleTests
 {
 	public class Sample005Tests
 	{
+		[Fact]
+		public void TheProgramsStart()
+		{
+			var programs = new[] { "LKCSharpSamplePrint.exe", "LKCSharpSampleBM.exe" }.Select(exe => System.Diagnostics.Process.Start(
+				new System.Diagnostics.ProcessStartInfo("mono", System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe)) { UseShellExecute = false })).ToList();
+			System.Threading.Thread.Sleep(4000);
+			foreach (var program in programs) {
+				Assert.False(program.HasExited);
+				program.Kill();
+			}
+		}
+
 		[Fact]
 		public void ConnectDisconnectAndExit()
 		{

@@ -1,6 +1,20 @@
+Imports System.Diagnostics
+Imports System.Linq
 Imports BELLANO.NETSampleBM
 
 Public Class Sample003Tests
+    ''' <summary>Each program starts into its window as a user starts it, 003 through Visual Basic's own start.</summary>
+    <Fact>
+    Public Sub TheProgramsStart()
+        Dim programs = {"BELLANONETSamplePrint.exe", "BELLANONETSampleBM.exe", "BELLANONETSampleMSR.exe"}.Select(
+            Function(exe) Process.Start(New ProcessStartInfo("mono", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe)) With {.UseShellExecute = False})).ToList()
+        Threading.Thread.Sleep(4000)
+        For Each program In programs
+            Assert.False(program.HasExited)
+            program.Kill()
+        Next
+    End Sub
+
     <Fact>
     Public Sub ConnectDisconnectAndExit()
         Using printer As New StandIn(), form = Show(New Form1())

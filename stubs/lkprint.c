@@ -61,12 +61,6 @@ static void cmd(int a, int b, int c)
 	out(d, 3);
 }
 
-static void cmd16(int a, int b, int n)
-{
-	unsigned char d[4] = { a, b, n & 0xff, (n >> 8) & 0xff };
-	out(d, 4);
-}
-
 /* Sends only the settings that differ from what the printer has now. */
 static void set_state(struct state s)
 {
@@ -98,6 +92,15 @@ static int begin(void)
 static int done(void)
 {
 	return werr ? LK_FAIL : LK_SUCCESS;
+}
+
+/* A call that is one command: sends it to the open port. */
+static int one_command(const void *command, size_t n)
+{
+	if (begin() != LK_SUCCESS)
+		return LK_NOT_OPENED;
+	out(command, n);
+	return done();
 }
 
 /* Reads exactly n bytes within ms milliseconds; 0 on success. */
@@ -244,7 +247,7 @@ int PrintNormal(const char *data)
 			else if (a == '3' && b == 'C')
 				s.size |= 0x01;
 			else if (a == 'f' && b == 'P')
-				cmd16(GS, 'V', 65);
+				out((unsigned char[]) { GS, 'V', 65, 0 }, 4);
 			else
 				out(p - 3, 4);
 			set_state(s);
@@ -319,32 +322,26 @@ int PrintBarCode(const char *data, int symbology, int height, int width, int ali
 	return done();
 }
 
-/* GS ( k: function fn of symbol cn with the parameter bytes in p. */
-static void sym2d(int cn, int fn, const void *p, int n)
+/* GS ( k: function fn of symbol cn with its parameter byte m, followed by n bytes of data. */
+static void sym2d(int cn, int fn, int m, const char *data, int n)
 {
-	unsigned char h[5] = { GS, '(', 'k', 0, 0 };
-	h[3] = (n + 2) & 0xff;
-	h[4] = (n + 2) >> 8;
-	out(h, 5);
-	out((unsigned char[]) { cn, fn }, 2);
-	out(p, n);
+	unsigned char h[8] = { GS, '(', 'k', (n + 3) & 0xff, (n + 3) >> 8, cn, fn, m };
+	out(h, 8);
+	out(data, n);
 }
 
-static int print2d(int cn, const char *data, int length, const unsigned char set[][2], int nset, int alignment)
+/* Sets functions fa and fb of symbol cn to a and b, stores the data and prints the symbol. */
+static int print2d(int cn, const char *data, int length, int fa, int a, int fb, int b, int alignment)
 {
 	struct state s = { alignment };
-	int i, n = length > 0 && length < (int)strlen(data) ? length : (int)strlen(data);
-	char *store = malloc(n + 1);
-	if (begin() != LK_SUCCESS || !store)
-		return free(store), LK_NOT_OPENED;
-	store[0] = '0';
-	memcpy(store + 1, data, n);
+	int n = length > 0 && length < (int)strlen(data) ? length : (int)strlen(data);
+	if (begin() != LK_SUCCESS)
+		return LK_NOT_OPENED;
 	set_state(s);
-	for (i = 0; i < nset; i++)
-		sym2d(cn, set[i][0], &set[i][1], 1);
-	sym2d(cn, 80, store, n + 1);
-	free(store);
-	sym2d(cn, 81, "0", 1);
+	sym2d(cn, fa, a, NULL, 0);
+	sym2d(cn, fb, b, NULL, 0);
+	sym2d(cn, 80, '0', data, n);
+	sym2d(cn, 81, '0', NULL, 0);
 	out("\n", 1);
 	reset_state();
 	return done();
@@ -352,14 +349,12 @@ static int print2d(int cn, const char *data, int length, const unsigned char set
 
 int PrintPDF417(const char *data, int length, int columns, int cellwidth, int alignment)
 {
-	const unsigned char set[][2] = { { 65, columns }, { 67, cellwidth } };
-	return print2d('0', data, length, set, 2, alignment);
+	return print2d('0', data, length, 65, columns, 67, cellwidth, alignment);
 }
 
 int PrintQRCode(const char *data, int length, int modulesize, int eclevel, int alignment)
 {
-	const unsigned char set[][2] = { { 67, modulesize }, { 69, '0' + eclevel } };
-	return print2d('1', data, length, set, 2, alignment);
+	return print2d('1', data, length, 67, modulesize, 69, '0' + eclevel, alignment);
 }
 
 /* Sends a 1-bit raster (rows of (w+7)/8 bytes) with GS v 0; mode is LK_BITMAP_*. */
@@ -375,14 +370,14 @@ static int raster(const unsigned char *bits, int w, int h, int alignment, int mo
 	return done();
 }
 
-/* Dark pixels (value below the threshold) become printed dots. */
-static unsigned char *to_bits(const unsigned char *px, int w, int h, int stride, int dark_below)
+/* Pixels that are dark (grey below 128), or inked (coverage from 128) where ink is set, become dots. */
+static unsigned char *to_bits(const unsigned char *px, int w, int h, int stride, int ink)
 {
 	int x, y, bw = (w + 7) / 8;
 	unsigned char *bits = calloc((size_t)bw * h + 1, 1);
 	for (y = 0; bits && y < h; y++)
 		for (x = 0; x < w; x++)
-			if (px[y * stride + x] < dark_below)
+			if ((px[y * stride + x] >= 128) == ink)
 				bits[y * bw + x / 8] |= 0x80 >> (x % 8);
 	return bits;
 }
@@ -391,7 +386,7 @@ int PrintBitmap(const char *file, int alignment, int mode)
 {
 	char *path = strdup(file), *c;
 	unsigned char *px, *bits;
-	int w, h, n, ret;
+	int w, h, n, shown, ret;
 	if (begin() != LK_SUCCESS)
 		return free(path), LK_NOT_OPENED;
 	for (c = path; *c; c++)
@@ -401,8 +396,9 @@ int PrintBitmap(const char *file, int alignment, int mode)
 	free(path);
 	if (!px)
 		return LK_FAIL;
-	bits = to_bits(px, w > PAPER_DOTS ? PAPER_DOTS : w, h, w, 128);
-	ret = raster(bits, w > PAPER_DOTS ? PAPER_DOTS : w, h, alignment, mode);
+	shown = w > PAPER_DOTS ? PAPER_DOTS : w;
+	bits = to_bits(px, shown, h, w, 0);
+	ret = raster(bits, shown, h, alignment, mode);
 	free(bits);
 	stbi_image_free(px);
 	return ret;
@@ -411,17 +407,16 @@ int PrintBitmap(const char *file, int alignment, int mode)
 /* Style bits: 8 bold, 16 italic, 32 underline. */
 int PrintText2Image(const char *text, const char *face, int style, int size, int alignment)
 {
-	cairo_surface_t *sf = cairo_image_surface_create(CAIRO_FORMAT_A8, 1, 1);
-	cairo_t *cr = cairo_create(sf);
+	cairo_surface_t *sf;
+	cairo_t *cr;
 	cairo_text_extents_t te;
 	cairo_font_extents_t fe;
-	unsigned char *px, *bits;
-	int w, h, i, ret;
-	if (begin() != LK_SUCCESS) {
-		cairo_destroy(cr);
-		cairo_surface_destroy(sf);
+	unsigned char *bits;
+	int w, h, ret;
+	if (begin() != LK_SUCCESS)
 		return LK_NOT_OPENED;
-	}
+	sf = cairo_image_surface_create(CAIRO_FORMAT_A8, 1, 1);
+	cr = cairo_create(sf);
 	cairo_select_font_face(cr, face, style & 16 ? CAIRO_FONT_SLANT_ITALIC : CAIRO_FONT_SLANT_NORMAL,
 	                       style & 8 ? CAIRO_FONT_WEIGHT_BOLD : CAIRO_FONT_WEIGHT_NORMAL);
 	cairo_set_font_size(cr, size);
@@ -444,10 +439,7 @@ int PrintText2Image(const char *text, const char *face, int style, int size, int
 		cairo_fill(cr);
 	}
 	cairo_surface_flush(sf);
-	px = cairo_image_surface_get_data(sf);
-	for (i = 0; i < cairo_image_surface_get_stride(sf) * h; i++)
-		px[i] = 255 - px[i];
-	bits = to_bits(px, w, h, cairo_image_surface_get_stride(sf), 128);
+	bits = to_bits(cairo_image_surface_get_data(sf), w, h, cairo_image_surface_get_stride(sf), 1);
 	ret = raster(bits, w, h, alignment, 0);
 	free(bits);
 	cairo_destroy(cr);
@@ -458,80 +450,50 @@ int PrintText2Image(const char *text, const char *face, int style, int size, int
 
 int BlackMarkON(int feed)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	out((unsigned char[]) { GS, '(', 'F', 4, 0, 1, 0, feed & 0xff, (feed >> 8) & 0xff }, 9);
-	return done();
+	return one_command((unsigned char[]) { GS, '(', 'F', 4, 0, 1, 0, feed & 0xff, (feed >> 8) & 0xff }, 9);
 }
 
 int BlackMarkSearch(void)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	out((unsigned char[]) { GS, 0x0c }, 2);
-	return done();
+	return one_command((unsigned char[]) { GS, 0x0c }, 2);
 }
 
 /* Page mode on (ESC L); off prints the page and returns to standard mode (FF). */
 int SetPageMode(int on)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	if (on)
-		out((unsigned char[]) { ESC, 'L' }, 2);
-	else
-		out("\f", 1);
-	return done();
+	return on ? one_command((unsigned char[]) { ESC, 'L' }, 2) : one_command("\f", 1);
 }
 
 /* The page's height in millimetres at 8 dots a millimetre, across the whole paper width. */
 int SetPrintingArea(int height)
 {
 	int dots = height * 8;
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	out((unsigned char[]) { ESC, 'W', 0, 0, 0, 0, PAPER_DOTS & 0xff, PAPER_DOTS >> 8, dots & 0xff, (dots >> 8) & 0xff }, 10);
-	return done();
+	return one_command((unsigned char[]) { ESC, 'W', 0, 0, 0, 0, PAPER_DOTS & 0xff, PAPER_DOTS >> 8, dots & 0xff, (dots >> 8) & 0xff }, 10);
 }
 
 int SetPrintDirection(int direction)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	cmd(ESC, 'T', direction);
-	return done();
+	return one_command((unsigned char[]) { ESC, 'T', direction }, 3);
 }
 
 int SetAbsoluteVertical(int position)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	cmd16(GS, '$', position);
-	return done();
+	return one_command((unsigned char[]) { GS, '$', position & 0xff, (position >> 8) & 0xff }, 4);
 }
 
 int SetRelativeVertical(int position)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	cmd16(GS, '\\', position);
-	return done();
+	return one_command((unsigned char[]) { GS, '\\', position & 0xff, (position >> 8) & 0xff }, 4);
 }
 
 int MSRSelectTrack(int tracks)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	out((unsigned char[]) { 0x1c, 'm', 'S', tracks & 7 }, 4);
-	return done();
+	return one_command((unsigned char[]) { 0x1c, 'm', 'S', tracks & 7 }, 4);
 }
 
 int MSRReadCancel(void)
 {
-	if (begin() != LK_SUCCESS)
-		return LK_NOT_OPENED;
-	out((unsigned char[]) { 0x1c, 'm', 'C' }, 3);
-	return done();
+	return one_command((unsigned char[]) { 0x1c, 'm', 'C' }, 3);
 }
 
 /* Fills each buffer with its track, NUL-terminated; the buffers hold at least 256 bytes. */

@@ -26,8 +26,6 @@ namespace SampleTests
 			process.StandardOutput.ReadLine();
 		}
 
-		public static string Path002 { get { return Path.Combine(Root, "002_BELLANONETSamplePrint/src"); } }
-
 		public byte[] Recording
 		{
 			get

@@ -368,7 +368,7 @@ namespace LKCSharpSamplePrint
 			LKPrint.PrintNormal("Code 128 B barcode\n");
 			LKPrint.PrintBarCode("{BCode 128", 111, 40, 576, 1, 2);
 			LKPrint.PrintNormal("Code 128 C barcode\n");
-			LKPrint.PrintBarCode("{C12345", 111, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("{C123456", 111, 40, 576, 1, 2);
 			LKPrint.PrintNormal("Codabar barcode\n");
 			LKPrint.PrintBarCode("A1029384756A", 108, 40, 576, 1, 2);
 			LKPrint.PrintNormal("\n-----end of barcode-----\n\n");

@@ -244,7 +244,7 @@ Public Class Form1
         iRet = PrintBarCode("{BCode 128", 111, 40, 576, 1, _
                             2)
         iRet = PrintNormal("Code 128 C barcode" & vbCrLf)
-        iRet = PrintBarCode("{C12345", 111, 40, 576, 1, _
+        iRet = PrintBarCode("{C123456", 111, 40, 576, 1, _
                             2)
         iRet = PrintNormal("Codabar barcode" & vbCrLf)
         ' The Codabar data begins and ends with "A", which Codabar uses as start and stop

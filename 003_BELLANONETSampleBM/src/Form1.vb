@@ -195,7 +195,7 @@ Partial Public Class Form1
         PrintNormal("Code 128 B barcode" & vbCrLf)
         PrintBarCode("{BCode 128", 111, 40, 576, 1, 2)
         PrintNormal("Code 128 C barcode" & vbCrLf)
-        PrintBarCode("{C12345", 111, 40, 576, 1, 2)
+        PrintBarCode("{C123456", 111, 40, 576, 1, 2)
 
         'Codabar bar code recommand(130,420)
         PrintNormal("Codabar barcode" & vbCrLf)

@@ -571,7 +571,7 @@ namespace LKCSharpSampleBM
 			LKPrint.PrintNormal("Code 128 B barcode" + "\n");
 			LKPrint.PrintBarCode("{BCode 128", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Code 128 C barcode" + "\n");
-			LKPrint.PrintBarCode("{C12345", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
+			LKPrint.PrintBarCode("{C123456", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Codabar barcode" + "\n");
 			// In Codabar, the first and last characters are the start and stop characters, here
 			// both A.

@@ -52,7 +52,7 @@ namespace SampleTests
 			Assert.Contains("\u001dkF\u000a0987654321", rec);
 			Assert.Contains("\u001dkI\u000a{ACODE 128", rec);
 			Assert.Contains("\u001dkI\u000a{BCode 128", rec);
-			Assert.Contains("\u001dw\u0006\u001dH\u0002\u001dkI\u0007{C12345", rec);
+			Assert.Contains("\u001dw\u0006\u001dH\u0002\u001dkI\u0008{C123456", rec);
 			Assert.Contains("\u001dkG\u000cA1029384756A", rec);
 		}
 

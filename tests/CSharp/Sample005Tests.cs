@@ -59,7 +59,7 @@ namespace SampleTests
 		{
 			string rec = Print("Print BarCode");
 			Assert.Contains("\u001dkE\u000a1234567890", rec);
-			Assert.Contains("\u001dkI\u0007{C12345", rec);
+			Assert.Contains("\u001dkI\u0008{C123456", rec);
 			Assert.Contains("\u001dkG\u000cA1029384756A", rec);
 		}
 

@@ -56,6 +56,8 @@ Partial Public Class Form1
             MessageBox.Show("Close Port Failed!!!")
             Return
         End If
+        Timer1.Enabled = False
+        m_bMode = True
         btnOpen.Enabled = True
         btnClose.Enabled = False
         btnMSRRead.Enabled = False
@@ -87,10 +89,13 @@ Partial Public Class Form1
         Select Case nResult
             Case -1
                 MessageBox.Show("Write Error")
+                Return
             Case -2
                 MessageBox.Show("Fail to Read Printer Status")
+                Return
         End Select
         nStatus = LKPrint.status()
+        CheckBox1.Checked = False
         ' Bits &H80, &H20, &H10 and &H08 all tick "Printer OFF", and &H40 ticks "MSR Read". Only
         ' the first matching bit in this order is shown.
         If (nStatus And &H80) = &H80 Then

@@ -321,6 +321,7 @@ namespace LKCSharpSamplePrint
                     MessageBox.Show( "Error: Could not read file from disk. Original error: " + e2.Message);
                 }
             }
+            dlg.Dispose();
 			// This cut runs whether or not a bitmap was printed.
 			LKPrint.PrintNormal("\x1b|fP"); //full cut															
 		}

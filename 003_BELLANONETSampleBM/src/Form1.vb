@@ -149,6 +149,7 @@ Partial Public Class Form1
                 MessageBox.Show("Cannot read file from disk. Original error: " & myException.Message)
             End Try
         End If
+        openFileDialog1.Dispose()
     End Sub
     Private Sub btnPrintBarCode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrintBarCode.Click
         Dim ret As Long
@@ -250,6 +251,7 @@ Partial Public Class Form1
                 MessageBox.Show("Cannot read file from disk. Original error: " & myException.Message)
             End Try
         End If
+        openFileDialog1.Dispose()
 
 
         ' Black Mark Setting for Black Mark Media, 'step is font size(if font press is 1, '24 dot) * line count

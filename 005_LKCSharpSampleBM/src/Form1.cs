@@ -524,6 +524,7 @@ namespace LKCSharpSampleBM
 					MessageBox.Show("Error: Could not read file from disk. Original error: " + ex.Message);
 				}
 			}
+			fileDialog.Dispose();
 		}
 
 

@@ -201,8 +201,6 @@ Public Class Form1
         Dim iStatus As Long
         Dim strRet As String
         Dim strCommand As String
-        Dim strKey As String
-        strKey = "0123456789"
 
         strCommand = Chr(27)
 
@@ -364,16 +362,10 @@ Public Class Form1
     End Sub
 
     Private Sub btnPrint2DBarcode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint2DBarcode.Click
-        Dim strKey As String
         Dim strCommand As String
         Dim iRet As Long
         Dim iStatus As Long
         Dim strRet As String
-        Dim iAlign As Integer
-
-        iAlign = 0
-
-        strKey = "0123456789"
 
         strCommand = Chr(27)
 
@@ -413,8 +405,8 @@ Public Class Form1
         iRet = PrintPDF417("TELRADOR MOBILEPRINTER", 0, 8, 2, 1)
 
         iRet = PrintNormal("PDF417 Column=4, Cell Width = 2" & vbCrLf)
-        ' The label repeats the one at 365. Only the last argument differs, so the two printouts
-        ' are told apart by position, not by caption.
+        ' The label repeats the second one above. Only the last argument differs, so the two
+        ' printouts are told apart by position, not by caption.
         iRet = PrintPDF417("TELRADOR MOBILEPRINTER", 0, 4, 2, 0)
 
         iRet = PrintNormal("PDF417 Column=4, Cell Width = 3" & vbCrLf)

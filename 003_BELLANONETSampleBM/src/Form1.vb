@@ -154,8 +154,6 @@ Partial Public Class Form1
     Private Sub btnPrintBarCode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrintBarCode.Click
         Dim ret As Long
         Dim errmsg As String
-        Dim linechar As String
-        linechar = "0123456789"
         ret = PrinterCheck()
         Select Case ret
             Case -1
@@ -209,10 +207,8 @@ Partial Public Class Form1
     Private Sub btnPrintSample_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrintSample.Click
         Dim ret As Long
         Dim errmsg As String
-        Dim linechar As String
         Dim contain_bitmap As Integer = 0
         Dim fn As String = Nothing
-        linechar = "0123456789"
 
         ret = PrinterCheck()
         Select Case ret

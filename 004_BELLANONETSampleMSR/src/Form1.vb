@@ -96,21 +96,21 @@ Partial Public Class Form1
         End Select
         nStatus = LKPrint.status()
         CheckBox1.Checked = False
-        ' Bits &H80, &H20, &H10 and &H08 all tick "Printer OFF", and &H40 ticks "MSR Read". Only
-        ' the first matching bit in this order is shown.
-        If (nStatus And &H80) = &H80 Then
+        ' Printer off, paper empty, cover open and low battery all tick "Printer OFF", and MSR
+        ' read mode ticks "MSR Read". Only the first matching bit in this order is shown.
+        If (nStatus And LKPrint.LK_STS_PRINTEROFF) = LKPrint.LK_STS_PRINTEROFF Then
             CheckBox1.Checked = True
-        ElseIf (nStatus And &H40) = &H40 Then
+        ElseIf (nStatus And LKPrint.LK_STS_MSR_READ) = LKPrint.LK_STS_MSR_READ Then
             CheckBox2.Checked = True
-        ElseIf (nStatus And &H20) = &H20 Then
+        ElseIf (nStatus And LKPrint.LK_STS_PAPER_EMPTY) = LKPrint.LK_STS_PAPER_EMPTY Then
             CheckBox1.Checked = True
-        ElseIf (nStatus And &H10) = &H10 Then
+        ElseIf (nStatus And LKPrint.LK_STS_COVER_OPEN) = LKPrint.LK_STS_COVER_OPEN Then
             CheckBox1.Checked = True
-        ElseIf (nStatus And &H8) = &H8 Then
+        ElseIf (nStatus And LKPrint.LK_STS_BATTERY_LOW) = LKPrint.LK_STS_BATTERY_LOW Then
             CheckBox1.Checked = True
         End If
-        ' Polling starts only when the status reports bit &H40.
-        If (nStatus And &H40) <> &H40 Then
+        ' Polling starts only when the status reports MSR read mode.
+        If (nStatus And LKPrint.LK_STS_MSR_READ) <> LKPrint.LK_STS_MSR_READ Then
             txtMSRDATA1.Text = "MSR Not Read Mode"
             Return
         End If
@@ -155,7 +155,7 @@ Partial Public Class Form1
         Dim baTrack3(256) As Byte
         nResult = LKPrint.MSRReadTrack(baTrack1, baTrack2, baTrack3)
         Select Case nResult
-            Case 0
+            Case LKPrint.LK_SUCCESS
                 If m_bMode = False Then
                     'Makes data of three tracks to valid String
                     Dim ascii As New System.Text.ASCIIEncoding
@@ -178,7 +178,7 @@ Partial Public Class Form1
                 Else
                     txtMSRDATA1.Text = "Cancel to MSR Read"
                 End If
-            Case 1
+            Case LKPrint.LK_CHECKSUM_ERROR
                 If m_bMode = False Then
                     txtMSRDATA1.Text = "Check-Sum Error..."
                     Timer1.Interval = 1000
@@ -186,7 +186,7 @@ Partial Public Class Form1
                 Else
                     txtMSRDATA1.Text = "Cancel to MSR Read"
                 End If
-            Case 2
+            Case LKPrint.LK_TIMEOUT_ERROR
                 If m_bMode = False Then
                     txtMSRDATA1.Text = "Timeout Error..."
                     txtMSRDATA2.Text = "Timeout Error..."

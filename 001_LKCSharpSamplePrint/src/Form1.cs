@@ -314,7 +314,7 @@ namespace LKCSharpSamplePrint
                     // Any exception from reading or printing the file is caught and shown, so a
                     // bad file does not end the program.
                     if (( filename = dlg.FileName) != null)                    
-                        LKPrint.PrintBitmap(filename, 1, 0);                                                         
+                        LKPrint.PrintBitmap(filename, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_BITMAP_NORMAL);                                                         
                 }                
                 catch (Exception e2)
                 {
@@ -356,22 +356,22 @@ namespace LKCSharpSamplePrint
 			LKPrint.PrintNormal("3 of 9 barcode\n");
 			// Every barcode in this group uses the same height 40 and width 576; only the data and
 			// the type code change, and each type code must match the label printed above it.
-			LKPrint.PrintBarCode("1234567890", 109, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("1234567890", LKPrint.LK_BCS_Code39, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Code 93 barcode\n");
-			LKPrint.PrintBarCode("0123498765", 110, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("0123498765", LKPrint.LK_BCS_Code93, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Interleaved 2 of 5 barcode\n");
-			LKPrint.PrintBarCode("0987654321", 107, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("0987654321", LKPrint.LK_BCS_ITF, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Code 128 A barcode\n");
 			// The "{A", "{B" and "{C" prefixes are part of the data string, and each one matches
 			// the Code 128 variant named in the label above it. The C data uses only digits, in
 			// pairs.
-			LKPrint.PrintBarCode("{ACODE 128", 111, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("{ACODE 128", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Code 128 B barcode\n");
-			LKPrint.PrintBarCode("{BCode 128", 111, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("{BCode 128", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Code 128 C barcode\n");
-			LKPrint.PrintBarCode("{C123456", 111, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("{C123456", LKPrint.LK_BCS_Code128, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("Codabar barcode\n");
-			LKPrint.PrintBarCode("A1029384756A", 108, 40, 576, 1, 2);
+			LKPrint.PrintBarCode("A1029384756A", LKPrint.LK_BCS_Codabar, 40, 576, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 			LKPrint.PrintNormal("\n-----end of barcode-----\n\n");
 			LKPrint.PrintNormal("\x1b|fP"); //full cut															
 		
@@ -614,9 +614,9 @@ namespace LKCSharpSamplePrint
             // Page-mode setup order matters: page mode is enabled first, then the area and
             // direction are set, so both apply to the page being built.
             LKPrint.SetPrintingArea(80);
-            // Direction 3 matches the button caption "Right 90"; every page-mode line below is
-            // laid out in this rotated direction.
-            LKPrint.SetPrintDirection(3);
+            // LK_RIGHT90_DIRECTION matches the button caption "Right 90"; every page-mode line
+            // below is laid out in this rotated direction.
+            LKPrint.SetPrintDirection(LKPrint.LK_RIGHT90_DIRECTION);
             //normal
             LKPrint.PrintNormal("\x1b|3CDouble Height\n");
             LKPrint.PrintNormal("\x1b|2CDouble Width\n");
@@ -628,7 +628,7 @@ namespace LKCSharpSamplePrint
             LKPrint.PrintText("Double Width\r\n", 0, 0, 16);
             
             //HRI Char
-            LKPrint.PrintBarCode("1234567890", 109, 30, 512, 1, 2);
+            LKPrint.PrintBarCode("1234567890", LKPrint.LK_BCS_Code39, 30, 512, LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
             
             //this command to move the printing position to start point then print next data
             LKPrint.SetRelativeVertical(3);
@@ -648,8 +648,8 @@ namespace LKCSharpSamplePrint
 
             // This barcode prints after page mode is off, so it comes out unrotated below the
             // page-mode block.
-            LKPrint.PrintBarCode("{A18091028-424-2", 111, 40, 512, 
-                1, 2);
+            LKPrint.PrintBarCode("{A18091028-424-2", LKPrint.LK_BCS_Code128, 40, 512, 
+                LKPrint.LK_ALIGNMENT_CENTER, LKPrint.LK_HRI_TEXT_BELOW);
 
             // Every print handler ends by sending this cut, so each demo comes out as a separate
             // slip.

@@ -191,7 +191,7 @@ Public Class Form1
         ' VB does not treat backslash as an escape, so this literal holds two backslashes. The
         ' path is resolved against the process's current directory, not necessarily the folder of
         ' the executable.
-        iRet = PrintBitmap(".\\Logo.bmp", 0, 0)
+        iRet = PrintBitmap(".\\Logo.bmp", LK_ALIGNMENT_LEFT, LK_BITMAP_NORMAL)
         iRet = PrintNormal(strCommand + "|fP")
     End Sub
 
@@ -224,31 +224,31 @@ Public Class Form1
         iRet = PrintNormal("3 of 9 barcode" & vbCrLf)
         ' Only the data and the second argument vary between these calls. The label printed just
         ' before each call names the symbology that goes with that second argument.
-        iRet = PrintBarCode("1234567890", 109, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("1234567890", LK_BCS_Code39, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
         iRet = PrintNormal("Code 93 barcode" & vbCrLf)
-        iRet = PrintBarCode("0123498765", 110, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("0123498765", LK_BCS_Code93, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
         iRet = PrintNormal("Interleaved 2 of 5 barcode" & vbCrLf)
-        iRet = PrintBarCode("0987654321", 107, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("0987654321", LK_BCS_ITF, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
 
         iRet = PrintNormal("Code 128 A barcode" & vbCrLf)
         ' The "{A", "{B" and "{C" prefixes in the data match the Code 128 subset named on the
         ' label line above each call.
-        iRet = PrintBarCode("{ACODE 128", 111, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("{ACODE 128", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
         iRet = PrintNormal("Code 128 B barcode" & vbCrLf)
-        iRet = PrintBarCode("{BCode 128", 111, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("{BCode 128", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
         iRet = PrintNormal("Code 128 C barcode" & vbCrLf)
-        iRet = PrintBarCode("{C123456", 111, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("{C123456", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
         iRet = PrintNormal("Codabar barcode" & vbCrLf)
         ' The Codabar data begins and ends with "A", which Codabar uses as start and stop
         ' characters.
-        iRet = PrintBarCode("A1029384756A", 108, 40, 576, 1, _
-                            2)
+        iRet = PrintBarCode("A1029384756A", LK_BCS_Codabar, 40, 576, LK_ALIGNMENT_CENTER, _
+                            LK_HRI_TEXT_BELOW)
 
         iRet = PrintNormal("-----end of barcode-----" & vbCrLf & vbCrLf)
 

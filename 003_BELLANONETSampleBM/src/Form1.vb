@@ -141,7 +141,7 @@ Partial Public Class Form1
                     BlackMarkON(280)
                     ' An exception from any of these print calls is also caught below and shown
                     ' under the file-read message.
-                    PrintBitmap(fn, 1, 0)
+                    PrintBitmap(fn, LK_ALIGNMENT_CENTER, LK_BITMAP_NORMAL)
                     BlackMarkSearch()
                 End If
             Catch myException As Exception
@@ -177,29 +177,29 @@ Partial Public Class Form1
         '3 of 9 bar code recommand(150, 490) and printable paper width is 576
         PrintNormal("3 of 9 barcode" & vbCrLf)
         ' Every barcode is given the 576 dot printable width named in the comment above.
-        PrintBarCode("1234567890", 109, 40, 576, 1, 2)
+        PrintBarCode("1234567890", LK_BCS_Code39, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         '93 bar code recommand(90,230)
         PrintNormal("Code 93 barcode" & vbCrLf)
-        PrintBarCode("0123498765", 110, 40, 576, 1, 2)
+        PrintBarCode("0123498765", LK_BCS_Code93, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         'Interleaved 2 of 5 bar code recommand(145,480)
         PrintNormal("Interleaved 2 of 5 barcode" & vbCrLf)
         ' Interleaved 2 of 5 encodes digits in pairs, so this data keeps an even count of 10
         ' digits.
-        PrintBarCode("0987654321", 107, 40, 576, 1, 2)
+        PrintBarCode("0987654321", LK_BCS_ITF, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         'Code 128(A-C) bar code recommand(90,300)
         PrintNormal("Code 128 A barcode" & vbCrLf)
         ' The leading {A, {B and {C in the data match the Code 128 A, B and C labels printed above
         ' each barcode.
-        PrintBarCode("{ACODE 128", 111, 40, 576, 1, 2)
+        PrintBarCode("{ACODE 128", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         PrintNormal("Code 128 B barcode" & vbCrLf)
-        PrintBarCode("{BCode 128", 111, 40, 576, 1, 2)
+        PrintBarCode("{BCode 128", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         PrintNormal("Code 128 C barcode" & vbCrLf)
-        PrintBarCode("{C123456", 111, 40, 576, 1, 2)
+        PrintBarCode("{C123456", LK_BCS_Code128, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
 
         'Codabar bar code recommand(130,420)
         PrintNormal("Codabar barcode" & vbCrLf)
         ' Codabar data starts and ends with a start/stop character, here A at both ends.
-        PrintBarCode("A1029384756A", 108, 40, 576, 1, 2)
+        PrintBarCode("A1029384756A", LK_BCS_Codabar, 40, 576, LK_ALIGNMENT_CENTER, LK_HRI_TEXT_BELOW)
         PrintNormal("-----end of barcode-----" & vbCrLf)
         BlackMarkSearch()
     End Sub
@@ -323,7 +323,7 @@ Partial Public Class Form1
         ' The Integer flag is tested as a Boolean, so any nonzero value prints the bitmap; it is
         ' sent before BlackMarkSearch so it stays inside the same black-mark job.
         If contain_bitmap Then
-            PrintBitmap(fn, 1, 0)
+            PrintBitmap(fn, LK_ALIGNMENT_CENTER, LK_BITMAP_NORMAL)
         End If
         BlackMarkSearch()
     End Sub

@@ -100,10 +100,35 @@ namespace SampleTests
 			return shown;
 		}
 
-		/// <summary>Answers a file dialog: opens the file, or cancels where it is null.</summary>
+		const System.Reflection.BindingFlags Hidden = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+
+		/// <summary>The threads started while a file dialog is awaited, by the object that they were started on.</summary>
+		static readonly Dictionary<object, Thread> started = new Dictionary<object, Thread>();
+
+		/// <summary>Set where a file dialog is awaited; each thread started from there on, and from those, is kept in started
+		/// as it begins: Mono starts it through a helper that holds the thread's own start method.</summary>
+		static readonly AsyncLocal<bool> watching = new AsyncLocal<bool>(change => {
+			object helper = ((Delegate)typeof(Thread).GetField("m_Delegate", Hidden).GetValue(Thread.CurrentThread))?.Target;
+			if (change.ThreadContextChanged && change.CurrentValue && helper != null) {
+				object target = ((Delegate)helper.GetType().GetField("_start", Hidden).GetValue(helper)).Target;
+				if (target != null)
+					lock (started)
+						started[target] = Thread.CurrentThread;
+			}
+		});
+
+		/// <summary>Answers a file dialog, as a user does, once it has read its folder and made the thumbnails of its pictures:
+		/// opens the file, or cancels where it is null. Answered earlier, Mono's dialog can wait on its thumbnail thread for ever.</summary>
 		public static Action<Form> Pick(string file)
 		{
+			watching.Value = true;
 			return dialog => {
+				Control view = dialog.Controls.Cast<Control>().Single(c => c.GetType().Name == "MWFFileView");
+				object thumbnails = view.GetType().GetField("thumbCreator", Hidden).GetValue(view);
+				Thread thread;
+				lock (started)
+					if (thumbnails == null || !started.TryGetValue(thumbnails, out thread) || thread.IsAlive)
+						return;
 				if (file != null)
 					dialog.Controls.OfType<ComboBox>().Single(c => c.GetType() == typeof(ComboBox) && !c.Text.Contains("*")).Text = file;
 				Button(dialog, file == null ? "Cancel" : "Open").PerformClick();

@@ -112,9 +112,37 @@ Public Module Ui
         Return condition()
     End Function
 
-    ''' <summary>Answers a file dialog: opens the file, or cancels where it is Nothing.</summary>
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>The threads started while a file dialog is awaited, by the object that they were started on.</summary>
+    Private ReadOnly started As New Dictionary(Of Object, Thread)
+
+    ''' <summary>Set where a file dialog is awaited; each thread started from there on, and from those, is kept in started
+    ''' as it begins: Mono starts it through a helper that holds the thread's own start method.</summary>
+    Private ReadOnly watching As New AsyncLocal(Of Boolean)(
+        Sub(change)
+            Dim helper = CType(GetType(Thread).GetField("m_Delegate", Hidden).GetValue(Thread.CurrentThread), [Delegate])?.Target
+            If change.ThreadContextChanged AndAlso change.CurrentValue AndAlso helper IsNot Nothing Then
+                Dim target = CType(helper.GetType().GetField("_start", Hidden).GetValue(helper), [Delegate]).Target
+                If target IsNot Nothing Then
+                    SyncLock started
+                        started(target) = Thread.CurrentThread
+                    End SyncLock
+                End If
+            End If
+        End Sub)
+
+    ''' <summary>Answers a file dialog, as a user does, once it has read its folder and made the thumbnails of its pictures:
+    ''' opens the file, or cancels where it is Nothing. Answered earlier, Mono's dialog can wait on its thumbnail thread for ever.</summary>
     Public Function Pick(ByVal file As String) As Action(Of Form)
+        watching.Value = True
         Return Sub(dialog)
+                   Dim view = dialog.Controls.Cast(Of Control)().Single(Function(c) c.GetType().Name = "MWFFileView")
+                   Dim thumbnails = view.GetType().GetField("thumbCreator", Hidden).GetValue(view)
+                   Dim thread As Thread = Nothing
+                   SyncLock started
+                       If thumbnails Is Nothing OrElse Not started.TryGetValue(thumbnails, thread) OrElse thread.IsAlive Then Return
+                   End SyncLock
                    If file IsNot Nothing Then
                        dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("*")).Text = file
                    End If

@@ -87,7 +87,7 @@ namespace SampleTests
 			timer.Tick += delegate {
 				foreach (Form open in Application.OpenForms.Cast<Form>().ToList()) {
 					if (open.GetType().Name == "MessageBoxForm") {
-						shown.Add((string)open.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(open));
+						shown.Add((string)open.GetType().GetField("msgbox_text", Hidden).GetValue(open));
 						open.Close();
 					} else if (open != form && open.Modal && onDialog != null) {
 						onDialog(open);

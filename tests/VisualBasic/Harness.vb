@@ -89,7 +89,7 @@ Public Module Ui
         AddHandler timer.Tick, Sub()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If open.GetType().Name = "MessageBoxForm" Then
-                                           shown.Add(CStr(open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(open)))
+                                           shown.Add(CStr(open.GetType().GetField("msgbox_text", Hidden).GetValue(open)))
                                            open.Close()
                                        ElseIf open.Modal AndAlso onDialog IsNot Nothing Then
                                            onDialog(open)
